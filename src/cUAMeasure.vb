@@ -17,9 +17,9 @@ Public Class cUAMeasure
     End Sub
 
     Friend Sub postHit(strSessionControl As String)
-        Dim bytBody() As Byte = Text.Encoding.UTF8.GetBytes("v=1&tid=" & Uri.EscapeDataString(My.Settings.strUATrackingID) &
-            "&cid=" & strClientID & "&t=event&ea=" & Uri.EscapeDataString(strAction) & "&sc=" & strSessionControl)
         Try
+            Dim bytBody() As Byte = Text.Encoding.UTF8.GetBytes("v=1&tid=" & Uri.EscapeDataString(My.Settings.strUATrackingID) &
+                "&cid=" & strClientID & "&t=event&ea=" & Uri.EscapeDataString(strAction) & "&sc=" & strSessionControl)
             Dim request As Net.HttpWebRequest = Net.WebRequest.Create(My.Settings.strUACollectURL)
             request.Method = "POST"
             request.ContentType = "application/x-www-form-urlencoded"
@@ -29,7 +29,7 @@ Public Class cUAMeasure
             End Using
             request.GetResponse().Close()
         Catch ex As Exception
-            'A collector that can't be reached must not stop the job
+            'Analytics that fail, or a collector that can't be reached, must not stop the job
         End Try
     End Sub
 End Class
