@@ -19,8 +19,10 @@ Public Class frmSS3Utilities
         objWMIService = GetObject("winmgmts:{impersonationLevel=impersonate}!\\" & strComputer & "\root\default:StdRegProv")
         strKeyPath = "SOFTWARE\Bentley\Installed_Products"
         ' &H80000002 is HKEY_LOCAL_MACHINE. EnumKey fills arrSubkeys with the subkey names under
-        ' strKeyPath.
-        objWMIService.EnumKey(&H80000002, strKeyPath, arrSubkeys)
+        ' strKeyPath. Without that key no edition can be found, so a failure goes to eh.
+        On Error GoTo eh
+        If objWMIService.EnumKey(&H80000002, strKeyPath, arrSubkeys) <> 0 Then GoTo eh
+        On Error GoTo 0
 
         For Each objRegistry In arrSubkeys
             ' Resume Next keeps one entry with a missing or unreadable value from stopping the
@@ -59,10 +61,10 @@ Public Class frmSS3Utilities
         ' Wow6432Node holds the 32-bit registry view on 64-bit Windows. Entries are matched on
         ' PathName content, so the subkey names may be anything.
         strSoftwareKeyPath = "SOFTWARE\Wow6432Node\Bentley\GEOPAK"
-        ' If the GEOPAK key cannot be enumerated, control jumps to eh, which skips the PathName
-        ' loop, so the detection checks below still run.
+        ' If the GEOPAK key cannot be enumerated (an error, or a failure code), control jumps to
+        ' eh, which skips the PathName loop, so the detection checks below still run.
         On Error GoTo eh
-        objWMIService.EnumKey(&H80000002, strSoftwareKeyPath, arrSoftwareKeys)
+        If objWMIService.EnumKey(&H80000002, strSoftwareKeyPath, arrSoftwareKeys) <> 0 Then GoTo eh
         On Error GoTo 0
         ' GoTo 0 only switches handling off; GoTo -1 also clears the current error, so later
         ' handlers in this Sub can still take effect.
@@ -300,6 +302,7 @@ eh:     On Error GoTo 0
             ' Both paths end in "\" because each is stored with one appended, so "W:\A\" and
             ' "w:\a\" count as the same folder.
             If UCase(My.Settings.strHOMEV8i) = UCase(txtNORVERIO_USER.Text) Then
+                My.Settings.strHOMEV8i = ""
                 txtHOMEV8i.Text = ""
                 Beep()
                 MsgBox("The User Preference File location for V8iSTD cannot be the same as ODOTcadd")
