@@ -83,7 +83,7 @@ Public Class frmSS3Utilities
             ElseIf strProductName Like "*(SELECTseries 4)*" Then
                 objWMIService.GetStringValue(&H80000002, strSoftwareKeyPath & "\" & strSoftwareEntry, "PathName", GlobalVariables.strProgramPathGK4)
             ElseIf strProductName Like "*(SELECTseries 10)*" Then
-                objWMIService.GetStringValue(&H80000002, strSoftwareKeyPath & "\" & strSoftwareEntry, "PathName", GlobalVariables.strProgrampathGK10)
+                objWMIService.GetStringValue(&H80000002, strSoftwareKeyPath & "\" & strSoftwareEntry, "PathName", GlobalVariables.strProgramPathGK10)
             End If
             On Error GoTo 0
         Next
@@ -110,7 +110,7 @@ eh:     On Error GoTo 0
             If My.Computer.FileSystem.FileExists(GlobalVariables.strProgramPathGK4 + "bin\geopak.exe") Then
                 GlobalVariables.binGEOPAKSS4 = True
             End If
-            If My.Computer.FileSystem.FileExists(GlobalVariables.strProgrampathGK10 + "bin\geopak.exe") Then
+            If My.Computer.FileSystem.FileExists(GlobalVariables.strProgramPathGK10 + "bin\geopak.exe") Then
                 GlobalVariables.binGEOPAKSS10 = True
             End If
         End If
@@ -126,7 +126,7 @@ eh:     On Error GoTo 0
             If My.Computer.FileSystem.FileExists(GlobalVariables.strProgramPathGK4 + "bin\geopak.exe") Then
                 GlobalVariables.binGEOPAKSS4 = True
             End If
-            If My.Computer.FileSystem.FileExists(GlobalVariables.strProgrampathGK10 + "bin\geopak.exe") Then
+            If My.Computer.FileSystem.FileExists(GlobalVariables.strProgramPathGK10 + "bin\geopak.exe") Then
                 GlobalVariables.binGEOPAKSS10 = True
             End If
         End If
@@ -142,7 +142,7 @@ eh:     On Error GoTo 0
             If My.Computer.FileSystem.FileExists(GlobalVariables.strProgramPathGK4 + "bin\geopak.exe") Then
                 GlobalVariables.binGEOPAKSS4 = True
             End If
-            If My.Computer.FileSystem.FileExists(GlobalVariables.strProgrampathGK10 + "bin\geopak.exe") Then
+            If My.Computer.FileSystem.FileExists(GlobalVariables.strProgramPathGK10 + "bin\geopak.exe") Then
                 GlobalVariables.binGEOPAKSS10 = True
             End If
         End If
@@ -185,7 +185,7 @@ eh:     On Error GoTo 0
         'Set NORVERIO_USER from the settings variables
         txtNORVERIO_USER.Text = My.Settings.strNORVERIO_USER
         'Set the NORVERIO PreciseCADD user settings
-        txtHOMEv8i.Text = My.Settings.strHOMEV8i
+        txtHOMEV8i.Text = My.Settings.strHOMEV8i
 
         'Check UA
         Dim newUA As New cUAMeasure
@@ -633,7 +633,7 @@ eh:     On Error GoTo 0
         Dim Response As Object
         Const strMsg = "Reset MicroStation Preferences"
 
-        If txtHomeV8i.Text = "" Then
+        If txtHOMEV8i.Text = "" Then
             MsgBox("The location for the HOMEv8i Folder has not been specified")
             Exit Sub
         Else
