@@ -317,19 +317,19 @@ eh:     On Error GoTo 0
     End Function
 
     Private Sub btnGetODOTcadd_Click(sender As Object, e As EventArgs) Handles btnGetODOTcadd.Click
-        Dim success As Boolean = getODOTcadd()
+        getODOTcadd()
     End Sub
 
     Private Sub btnODOTUSER_Click(sender As Object, e As EventArgs) Handles btnODOTUSER.Click
-        Dim success As Boolean = getNORVERIO_USER()
+        getNORVERIO_USER()
     End Sub
 
     Private Sub btnODOTstd_Click(sender As Object, e As EventArgs) Handles btnODOTstd.Click
-        Dim success As Boolean = getODOTstd()
+        getODOTstd()
     End Sub
 
     Private Sub btnHOMEv8i_Click(sender As Object, e As EventArgs) Handles btnHOMEv8i.Click
-        Dim success As Boolean = getV8iUser()
+        getV8iUser()
     End Sub
 
     Private Sub btnDeleteLocalTemp_Click(sender As Object, e As EventArgs) Handles btnDeleteLocalTemp.Click
@@ -623,7 +623,7 @@ eh:     On Error GoTo 0
             Else
                 ' After a wrong folder the user is asked once more, but the help file is not
                 ' opened from this second choice.
-                success = getODOTcadd()
+                getODOTcadd()
             End If
         End If
     End Sub
