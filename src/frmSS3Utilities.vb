@@ -5,7 +5,7 @@
 Public Class frmSS3Utilities
     Private Sub frmSS3Utilities_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         Dim objWMIService As Object
-        Dim objRegistry As Object
+        Dim objSubkey As Object
         Dim arrSubkeys() As Object
         Dim strComputer As String
         Dim strKeyPath As String
@@ -24,31 +24,31 @@ Public Class frmSS3Utilities
         If objWMIService.EnumKey(&H80000002, strKeyPath, arrSubkeys) <> 0 Then GoTo eh
         On Error GoTo 0
 
-        For Each objRegistry In arrSubkeys
+        For Each objSubkey In arrSubkeys
             ' Resume Next keeps one entry with a missing or unreadable value from stopping the
             ' scan of the rest.
             On Error Resume Next
             'For each folder (such as MicroStation V8i (SELECTseries 3)), check if there is a key named DisplayProductName
-            objWMIService.GetStringValue(&H80000002, strKeyPath & "\" & objRegistry, "DisplayProductName", strProductName)
+            objWMIService.GetStringValue(&H80000002, strKeyPath & "\" & objSubkey, "DisplayProductName", strProductName)
             'Now, look inside the folder named MicroStation V8i (SELECTseries 3) and retrieve the value of DisplayIcon
 
             'Log the Install locations in the Global Variables
             If strProductName = "MicroStation V8i (SELECTseries 3)" Then
                 ' The stored DisplayIcon value is later tested with FileExists, so a product
                 ' counts as installed only if this value names an existing file.
-                objWMIService.GetStringValue(&H80000002, strKeyPath & "\" & objRegistry, "DisplayIcon", GlobalVariables.strPathMS3)
+                objWMIService.GetStringValue(&H80000002, strKeyPath & "\" & objSubkey, "DisplayIcon", GlobalVariables.strPathMS3)
             ElseIf strProductName = "MicroStation V8i (SELECTseries 4)" Then
-                objWMIService.GetStringValue(&H80000002, strKeyPath & "\" & objRegistry, "DisplayIcon", GlobalVariables.strPathMS4)
+                objWMIService.GetStringValue(&H80000002, strKeyPath & "\" & objSubkey, "DisplayIcon", GlobalVariables.strPathMS4)
             ElseIf strProductName = "MicroStation V8i (SELECTseries 10)" Then
-                objWMIService.GetStringValue(&H80000002, strKeyPath & "\" & objRegistry, "DisplayIcon", GlobalVariables.strPathMS10)
+                objWMIService.GetStringValue(&H80000002, strKeyPath & "\" & objSubkey, "DisplayIcon", GlobalVariables.strPathMS10)
             ElseIf strProductName = "Power GEOPAK V8i (SELECTseries 2)" Then
-                objWMIService.GetStringValue(&H80000002, strKeyPath & "\" & objRegistry, "DisplayIcon", GlobalVariables.strPathPG2)
+                objWMIService.GetStringValue(&H80000002, strKeyPath & "\" & objSubkey, "DisplayIcon", GlobalVariables.strPathPG2)
             ElseIf strProductName = "Power GEOPAK V8i (SELECTseries 3)" Then
-                objWMIService.GetStringValue(&H80000002, strKeyPath & "\" & objRegistry, "DisplayIcon", GlobalVariables.strPathPG3)
+                objWMIService.GetStringValue(&H80000002, strKeyPath & "\" & objSubkey, "DisplayIcon", GlobalVariables.strPathPG3)
             ElseIf strProductName = "Power GEOPAK V8i (SELECTseries 4)" Then
-                objWMIService.GetStringValue(&H80000002, strKeyPath & "\" & objRegistry, "DisplayIcon", GlobalVariables.strPathPG4)
+                objWMIService.GetStringValue(&H80000002, strKeyPath & "\" & objSubkey, "DisplayIcon", GlobalVariables.strPathPG4)
             ElseIf strProductName = "Power GEOPAK V8i (SELECTseries 10)" Then
-                objWMIService.GetStringValue(&H80000002, strKeyPath & "\" & objRegistry, "DisplayIcon", GlobalVariables.strPathPG10)
+                objWMIService.GetStringValue(&H80000002, strKeyPath & "\" & objSubkey, "DisplayIcon", GlobalVariables.strPathPG10)
             End If
             ' Restores normal error handling after each entry so errors outside the loop are not
             ' silently skipped.
